@@ -534,7 +534,7 @@ Public Class NORISIO
 
 #Region ":: FILE DOWNLOAD"
     Private Sub DownloadFile(ByVal NewFile As VELMETIAClientApplicationFile)
-        Dim targetURI As String = "https://patchserver.example/ClientPatcher/"
+        Dim targetURI As String = My.Settings.PatchServer
 
         If Not Directory.Exists(Me.CurrentWorkingDirectory & Me.VELMETIADownloadFolder) Then
             Directory.CreateDirectory(Me.CurrentWorkingDirectory & Me.VELMETIADownloadFolder)

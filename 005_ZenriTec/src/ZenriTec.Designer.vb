@@ -32,7 +32,7 @@ Partial Class ZenriTec
         'ZenriTec
         '
         Me.CanHandleSessionChangeEvent = False
-        Me.CanHandleSystemLogOffEvent = False
+        Me.CanShutdown = False
         Me.ServiceName = "ZenriTec"
         CType(Me.MyTimer, System.ComponentModel.ISupportInitialize).EndInit()
 
