@@ -700,7 +700,7 @@ Public Class SystemData
             For Each mo In mosCS.Get()
                 ' The manufacturer is kept only if something remains after stripping spaces,
                 ' underscores and pipes. For example, "__ABC |" is stored as "ABC".
-                If (mo.Item("manufacturer")) IsNot Nothing And Not String.IsNullOrEmpty(mo.Item("manufacturer").ToString.Trim(trimChars)) Then ComputerManufacturer = mo.Item("manufacturer").ToString().Trim(trimChars)
+                If (mo.Item("manufacturer")) IsNot Nothing AndAlso Not String.IsNullOrEmpty(mo.Item("manufacturer").ToString.Trim(trimChars)) Then ComputerManufacturer = mo.Item("manufacturer").ToString().Trim(trimChars)
                 If mo.Item("model") IsNot Nothing Then ComputerModel = mo.Item("model").ToString().Trim()
                 If mo.Item("systemtype") IsNot Nothing Then SystemType = mo.Item("systemtype").ToString().Trim()
                 If mo.Item("totalphysicalmemory") IsNot Nothing Then TotalPhysicalMemory = mo.Item("totalphysicalmemory").ToString().Trim()
@@ -739,7 +739,7 @@ Public Class SystemData
                 If mo.Item("Manufacturer") IsNot Nothing Then BiosManufacturer = mo.Item("Manufacturer").ToString().Trim()
                 ' A serial of "0" or the placeholder text is ignored, so the field keeps its
                 ' earlier value. The stored value is trimmed of spaces only.
-                If (mo.Item("SerialNumber") IsNot Nothing) And (mo.Item("SerialNumber").ToString.Trim(trimChars) <> "0") And Not mo.Item("SerialNumber").ToString().Trim().Equals("To Be Filled By O.E.M.") Then BiosSerial = mo.Item("SerialNumber").ToString().Trim()
+                If (mo.Item("SerialNumber") IsNot Nothing) AndAlso (mo.Item("SerialNumber").ToString.Trim(trimChars) <> "0") AndAlso Not mo.Item("SerialNumber").ToString().Trim().Equals("To Be Filled By O.E.M.") Then BiosSerial = mo.Item("SerialNumber").ToString().Trim()
             Next
         Catch ex As Exception
             LogException("Grabbing BIOS Info", ex)

@@ -242,7 +242,7 @@ Public Class RegistrationForm
             Try
 
                 Dim endpoint As New EndpointAddress("http://localhost:8084/ZenriTec")
-                Dim binding As New WSHttpBinding()
+                Dim binding As New WSHttpBinding(SecurityMode.None)
                 updater_client = New ZenriTecInterfaceClient(binding, endpoint)
 
                 Dim rtn As String = updater_client.LaunchVELMETIAApp(Assembly.GetEntryAssembly.Location)
@@ -407,7 +407,7 @@ Public Class RegistrationForm
                         Environment.SetEnvironmentVariable("RemoteConnect-Vpn", CType(client.Vpn, String), EnvironmentVariableTarget.Machine)
                     End If
 
-                Catch ex As Security.SecurityException
+                Catch ex As System.Security.SecurityException
                     LogError("setting environmental variable", ex)
                     MessageBox.Show("Your VELMETIA product may not work as expected as this utility has failed to write system environmental variables after registration.  Please run this application as an administrator or disable UAC and try again.  If this problem persists, please contact VELMETIA Support.", "SecurityException Recieved", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End Try
@@ -470,7 +470,7 @@ Public Class RegistrationForm
     Private Sub StatusLabel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StatusLabel.DoubleClick
         Try
             ' Opens the log file with its associated application.
-            Diagnostics.Process.Start(StdOutLogger.LogFile)
+            System.Diagnostics.Process.Start(StdOutLogger.LogFile)
             has_viewed_log = True
         Catch ex As Exception
             LogError("launching the logfile in notepad", ex)
@@ -490,7 +490,7 @@ Public Class RegistrationForm
         Dim SerializedString_result As String = String.Empty
         Try
             Dim endpoint As New EndpointAddress("http://localhost:8084/ZenriTec")
-            Dim binding As New WSHttpBinding()
+            Dim binding As New WSHttpBinding(SecurityMode.None)
             client = New ZenriTecInterfaceClient(binding, endpoint)
 
             ' Makes at most five attempts, sleeping 2500 ms after each empty result, including the
