@@ -139,7 +139,7 @@ Namespace StandIn
             End SyncLock
             Dim session As SessionInformation
             Using reader As New StreamReader(Path.Combine(Store.DataFolder, "session.xml"))
-                session = CType(New XmlSerializer(GetType(SessionInformation)).Deserialize(reader), SessionInformation)
+                session = CType(New XmlSerializer(GetType(SessionInformation), "http://remoteconnect.example/").Deserialize(reader), SessionInformation)
             End Using
             session.ConfigurationFileLauncher = Path.GetFullPath(Path.Combine(Store.DataFolder, session.ConfigurationFileLauncher))
             Return session

@@ -27,9 +27,9 @@ Namespace RemoteConnect
         Public ReadOnly Property IsAdministrator As Boolean
             Get
                 Try
-                    Dim windows_id As Security.Principal.WindowsIdentity = Security.Principal.WindowsIdentity.GetCurrent
-                    Dim win_principal As Security.Principal.WindowsPrincipal = New System.Security.Principal.WindowsPrincipal(windows_id)
-                    Return win_principal.IsInRole(Security.Principal.WindowsBuiltInRole.Administrator)
+                    Dim windows_id As System.Security.Principal.WindowsIdentity = System.Security.Principal.WindowsIdentity.GetCurrent
+                    Dim win_principal As System.Security.Principal.WindowsPrincipal = New System.Security.Principal.WindowsPrincipal(windows_id)
+                    Return win_principal.IsInRole(System.Security.Principal.WindowsBuiltInRole.Administrator)
                 Catch ex As Exception
                     LogError("testing administrator role", ex)
                     Return False
@@ -126,7 +126,7 @@ Namespace RemoteConnect
 
                         Try
                             Dim ep As New EndpointAddress("http://localhost:8084/ZenriTec")
-                            Dim myBinding As New WSHttpBinding
+                            Dim myBinding As New WSHttpBinding(SecurityMode.None)
                             client = New ZenriTecInterfaceClient(myBinding, ep)
 
                             Try
@@ -292,7 +292,7 @@ Namespace RemoteConnect
                     LogMessage(String.Format("Attempting VPN run {0} of {1}.", attempt, max_attempts))
                     Dim current_directory As String = Environment.CurrentDirectory
 
-                    Dim p As Diagnostics.Process = System.Diagnostics.Process.Start(current_directory & IO.Path.DirectorySeparatorChar & "VpnLaunch.exe")
+                    Dim p As System.Diagnostics.Process = System.Diagnostics.Process.Start(current_directory & IO.Path.DirectorySeparatorChar & "VpnLaunch.exe")
                     Dim exited As Boolean = p.WaitForExit(90000)
 
                     If Not exited Then
@@ -595,7 +595,7 @@ Namespace RemoteConnect
                     Dim args As String = "disconnect"
                     LogMessage(String.Format("To disconnect VPN, launching: '{0}' {1}", cisco_client, args))
 
-                    Dim disconnect As New Diagnostics.Process
+                    Dim disconnect As New System.Diagnostics.Process
                     disconnect.StartInfo.FileName = cisco_client
                     disconnect.StartInfo.Arguments = args
                     disconnect.StartInfo.WindowStyle = ProcessWindowStyle.Hidden

@@ -1,0 +1,84 @@
+Imports System.Net
+
+''' <summary>
+''' The RemoteConnect client's steps against the running stand-in RemoteConnect server
+''' (stubs/Server). Under Mono the machine variables read Nothing, so the hardware token comes from
+''' a registration made here.
+''' </summary>
+Public Class ClientComputerTests
+
+    ''' <summary>
+    ''' The client with this machine's scan in hand and, where asked, a hardware token for it.
+    ''' </summary>
+    Private Class TestComputer
+        Inherits RemoteConnectClientComputer
+
+        Public Sub New(ByVal withHardwareToken As Boolean)
+            serialized_computer = New SystemData(True).toXmlString()
+            If withHardwareToken Then HardwareToken = service.HardwareLoginAndUpdate(Register(serialized_computer), serialized_computer)
+        End Sub
+
+        Public Function SessionIsOpen() As Boolean
+            Return service.RenewSession(hardware_token, user_token)
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' Registers the hardware with the stand-in, as the registration window (003) does, and
+    ''' answers the new pid.
+    ''' </summary>
+    Private Shared Function Register(ByVal hardware As String) As String
+        Dim envelope As String = "<?xml version=""1.0"" encoding=""utf-8""?><soap:Envelope xmlns:soap=""http://schemas.xmlsoap.org/soap/envelope/""><soap:Body>" &
+            "<Registration xmlns=""http://remoteconnect.velmetia.org/""><hardware>" & System.Security.SecurityElement.Escape(hardware) & "</hardware><location>Test lab</location></Registration></soap:Body></soap:Envelope>"
+        Using web As New WebClient
+            web.Headers.Add("Content-Type", "text/xml; charset=utf-8")
+            web.Headers.Add("SOAPAction", """http://remoteconnect.velmetia.org/Registration""")
+            Dim answer As String = web.UploadString("http://127.0.0.1:8085/RemoteConnect.asmx", envelope)
+            Return Text.RegularExpressions.Regex.Match(answer, "<Pid[^>]*>(\d+)</Pid>").Groups(1).Value
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub SessionRunsFromLoginToCleanup()
+        Dim computer As New TestComputer(True)
+        Assert.False(String.IsNullOrEmpty(computer.HardwareToken))
+
+        Assert.True(computer.UserAuthenticate("jdoe", "secret-1"))
+        Assert.True(computer.RetrieveConfiguration())
+        Dim gateway As VELMETIA.Services.RemoteConnect.UserCredentials = computer.SessionInformation.Credentials(0)
+        Assert.Equal("RC\jdoe", gateway.Username)
+        Assert.Equal("secret-1", gateway.Password)
+
+        Assert.True(computer.WriteRdpConfiguration())
+        Assert.EndsWith(".rdp", computer.RdpFileName)
+        Assert.Equal(computer.SessionInformation.ConfigurationSettings, File.ReadAllText(computer.RdpFileName))
+
+        Dim launcher As Process = computer.LaunchRdp()
+        Assert.True(launcher.WaitForExit(20000))
+        Assert.Equal(0, launcher.ExitCode)
+        Assert.True(computer.SessionIsOpen())
+
+        computer.CloseSession()
+        computer.DeleteConfiguration()
+
+        Assert.False(computer.SessionIsOpen())
+        Assert.False(File.Exists(computer.RdpFileName))
+        Assert.False(New TSCredentials().RemoveCredentials(TSCredentials.CredentialType.TS_GATEWAY_CREDENTIALS, gateway.ServerName))
+        Assert.False(New TSCredentials().RemoveCredentials(TSCredentials.CredentialType.TS_DOMAIN_CREDENTIALS, "desktop.remoteconnect.test"))
+    End Sub
+
+    <Fact>
+    Public Sub WrongPasswordIsRefused()
+        Dim computer As New TestComputer(True)
+        Assert.False(computer.UserAuthenticate("jdoe", "wrong"))
+        Assert.False(computer.UserAuthenticate("nobody", "secret-1"))
+    End Sub
+
+    <Fact>
+    Public Sub EnvironmentWithoutPidIsInvalid()
+        Dim computer As New TestComputer(False)
+        Dim refused As Exception = Assert.Throws(Of Exception)(Sub() computer.ValidateEnvironment())
+        Assert.Equal("Invalid environment detected.  Missing pid number.", refused.Message)
+        Assert.False(computer.HardwareAuthenticate())
+    End Sub
+End Class
