@@ -15,6 +15,8 @@ Public Class ServiceTests
             Assert.Equal(File.ReadAllText("/etc/machine-id").Trim(), profile.WindowsSerialNumber)
             Assert.True(profile.IsStrong())
             Assert.Equal("PID-7", channel.MachinePID())
+            Assert.StartsWith("Started /bin/true as process ", channel.LaunchVELMETIAApp("/bin/true"))
+            Assert.StartsWith("Failed to start /nonexistent/app.exe: ", channel.LaunchVELMETIAApp("/nonexistent/app.exe"))
             factory.Close()
         Finally
             host.Close()
