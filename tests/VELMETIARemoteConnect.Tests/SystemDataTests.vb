@@ -36,6 +36,32 @@ Public Class SystemDataTests
     End Sub
 
     <Fact>
+    Public Sub ScanListsTheInstalledFrameworksFromTheRegistry()
+        Const ndp As String = "SOFTWARE\Microsoft\NET Framework Setup\NDP"
+        Dim existed As Boolean = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(ndp) IsNot Nothing
+        Using v2 As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(ndp & "\v2.0.50727")
+            v2.SetValue("Version", "2.0.50727.4927")
+            v2.SetValue("SP", 2)
+            v2.SetValue("Install", 1)
+        End Using
+        Using full As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(ndp & "\v4\Full")
+            full.SetValue("Version", "4.5.51209")
+            full.SetValue("SP", 0)
+            full.SetValue("Install", 1)
+        End Using
+        Try
+            Assert.Equal({"2.0.50727.4927sp2", "4.5.51209sp0-full"}, New SystemData(True).MsNetVersions.OrderBy(Function(v) v))
+        Finally
+            If existed Then
+                Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree(ndp & "\v2.0.50727")
+                Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree(ndp & "\v4")
+            Else
+                Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree(ndp)
+            End If
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub DifferingStrongIdentifierInvalidatesDespiteEnoughMatches()
         Dim mine As SystemData = Profile("CPU-1", "VOL-1", "AA")
         Dim other As SystemData = Profile("CPU-1", "VOL-1", "AA")

@@ -46,7 +46,7 @@ Public Class NorisioTests
         Assert.True(Directory.Exists(folder & "sub"))
     End Sub
 
-    Private Function Decompress(ByVal entry As VELMETIAClientApplicationFile, ByVal content As String, ByVal gzip As Boolean) As List(Of String)
+    Private Function Decompress(ByVal entry As VELMETIAClientApplicationFile, ByVal content As String, ByVal gzip As Boolean, Optional ByVal updateReady As Action = Nothing) As List(Of String)
         Using target As FileStream = File.Create(folder & "VELMETIAFiles/" & entry.FileCode)
             Using packer As Stream = If(gzip, CType(New GZipStream(target, CompressionMode.Compress), Stream), New DeflateStream(target, CompressionMode.Compress))
                 Dim data() As Byte = Text.Encoding.UTF8.GetBytes(content)
@@ -56,6 +56,7 @@ Public Class NorisioTests
         Dim norisio As New NORISIO With {.FilesToDecompress = New ObjectModel.Collection(Of VELMETIAClientApplicationFile) From {entry}}
         Dim messages As New List(Of String)
         AddHandler norisio.FileDecompressionMessage, Sub(m) messages.Add(m)
+        If updateReady IsNot Nothing Then AddHandler norisio.ServiceUpdateReady, Sub() updateReady()
         norisio.DecompressFiles()
         Return messages
     End Function
@@ -69,6 +70,16 @@ Public Class NorisioTests
 
         Assert.Equal({"lib.txt replaced."}, Decompress(Entry("lib.txt", "deflated", "lib.z"), "deflated", False))
         Assert.Equal("deflated", File.ReadAllText(folder & "lib.txt"))
+    End Sub
+
+    <Fact>
+    Public Sub NewUpdaterIsLeftBesideTheRunningOneAndAnnounced()
+        File.WriteAllText(folder & "ZenriTec.exe", "running updater")
+        Dim ready As Boolean = False
+        Assert.Empty(Decompress(Entry("ZenriTec.exe", "new updater", "z.gz"), "new updater", True, Sub() ready = True))
+        Assert.True(ready)
+        Assert.Equal("running updater", File.ReadAllText(folder & "ZenriTec.exe"))
+        Assert.Equal("new updater", File.ReadAllText(folder & "ZenriTec.exe.tmp"))
     End Sub
 
     <Fact>
