@@ -1,1 +1,2 @@
 <%@ WebHandler Language="VB" Class="StandIn.ClientPatcher" %>
+<%-- Stand-in for the patch server: see ClientPatcher in VELMETIARemoteService.vb. --%>
