@@ -5,16 +5,28 @@
 Public Class RegistrationFormTests
 
     ''' <summary>
-    ''' The window with a hardware profile already in hand, as if the service had sent it.
+    ''' The window on a machine whose variables hold no registration and, where one is given,
+    ''' with a hardware profile already in hand, as if the service had sent it.
     ''' </summary>
-    Private Class ProfiledForm
+    Private Class UnregisteredForm
         Inherits RegistrationForm
 
-        Public Sub New(ByVal profile As SystemData)
-            hardware_serialized = profile.toXmlString()
+        Public Sub New(Optional ByVal profile As SystemData = Nothing)
+            Pid = ""
+            RegistrationToken = ""
+            If profile IsNot Nothing Then hardware_serialized = profile.toXmlString()
             Show()
             Application.DoEvents()
         End Sub
+
+        ''' <summary>
+        ''' What the stand-in server gave the registration.
+        ''' </summary>
+        Public ReadOnly Property Given As VELMETIA.Services.RemoteConnect.RegisteredClient
+            Get
+                Return client
+            End Get
+        End Property
 
         ''' <summary>
         ''' Closing an unregistered window ends the process (exit code 1), so the test marks it
@@ -34,9 +46,7 @@ Public Class RegistrationFormTests
 
     <Fact>
     Public Sub RegistersThisMachineFromItsLocalScan()
-        Dim form As New RegistrationForm
-        form.Show()
-        Application.DoEvents()
+        Dim form As New UnregisteredForm
         Dim log As String = VELMETIA.Logging.StdOutLogger.LogFile
 
         Assert.StartsWith("VELMETIA Registration, PID N/A, HDW ", form.Text)
@@ -48,11 +58,13 @@ Public Class RegistrationFormTests
 
         Assert.Contains("Registration successful.", File.ReadAllText(log))
         Assert.NotEqual("", form.HardwarePid)
+        Assert.Equal(form.Given.Pid, form.Pid)
+        Assert.Equal(form.Given.RegistrationTicket, form.RegistrationToken)
     End Sub
 
     <Fact>
     Public Sub RegisterWithoutLocationIsRefused()
-        Dim form As New ProfiledForm(New SystemData(True))
+        Dim form As New UnregisteredForm(New SystemData(True))
         Assert.Equal("Invalid Location.", Registered(form, ""))
         form.CloseAfterTest()
     End Sub
@@ -60,7 +72,7 @@ Public Class RegistrationFormTests
     <Fact>
     Public Sub WeakProfileNeedsAToken()
         Dim weak As New SystemData With {.ProcessorID = "CPU-1", .MacAddresses = {"AA"}, .DisplayInformation = New DisplayData()}
-        Dim form As New ProfiledForm(weak)
+        Dim form As New UnregisteredForm(weak)
         Assert.True(form.enable_token.Checked)
         Assert.False(form.enable_token.Enabled)
         Assert.Equal("Invalid Token.", Registered(form, "Test lab"))

@@ -2,20 +2,34 @@ Imports System.Net
 
 ''' <summary>
 ''' The RemoteConnect client's steps against the running stand-in RemoteConnect server
-''' (stubs/Server). Under Mono the machine variables read Nothing, so the hardware token comes from
-''' a registration made here.
+''' (stubs/Server), with the machine variables of a registration made here.
 ''' </summary>
 Public Class ClientComputerTests
 
     ''' <summary>
-    ''' The client with this machine's scan in hand and, where asked, a hardware token for it.
+    ''' The client with this machine's scan in hand.
     ''' </summary>
     Private Class TestComputer
         Inherits RemoteConnectClientComputer
 
-        Public Sub New(ByVal withHardwareToken As Boolean)
+        Public Sub New()
             serialized_computer = New SystemData(True).toXmlString()
-            If withHardwareToken Then HardwareToken = service.HardwareLoginAndUpdate(Register(serialized_computer), serialized_computer)
+        End Sub
+
+        ''' <summary>
+        ''' Registers the hardware with the stand-in, as the registration window (003) does, and
+        ''' sets the machine variables it leaves: the new pid and registration ticket.
+        ''' </summary>
+        Public Sub Register()
+            Dim envelope As String = "<?xml version=""1.0"" encoding=""utf-8""?><soap:Envelope xmlns:soap=""http://schemas.xmlsoap.org/soap/envelope/""><soap:Body>" &
+                "<Registration xmlns=""http://remoteconnect.velmetia.org/""><hardware>" & System.Security.SecurityElement.Escape(serialized_computer) & "</hardware><location>Test lab</location></Registration></soap:Body></soap:Envelope>"
+            Using web As New WebClient
+                web.Headers.Add("Content-Type", "text/xml; charset=utf-8")
+                web.Headers.Add("SOAPAction", """http://remoteconnect.velmetia.org/Registration""")
+                Dim answer As String = web.UploadString("http://127.0.0.1:8085/RemoteConnect.asmx", envelope)
+                Pid = Text.RegularExpressions.Regex.Match(answer, "<Pid[^>]*>(\d+)</Pid>").Groups(1).Value
+                RegistrationToken = Text.RegularExpressions.Regex.Match(answer, "<RegistrationTicket[^>]*>(\w+)</RegistrationTicket>").Groups(1).Value
+            End Using
         End Sub
 
         Public Function SessionIsOpen() As Boolean
@@ -23,25 +37,11 @@ Public Class ClientComputerTests
         End Function
     End Class
 
-    ''' <summary>
-    ''' Registers the hardware with the stand-in, as the registration window (003) does, and
-    ''' answers the new pid.
-    ''' </summary>
-    Private Shared Function Register(ByVal hardware As String) As String
-        Dim envelope As String = "<?xml version=""1.0"" encoding=""utf-8""?><soap:Envelope xmlns:soap=""http://schemas.xmlsoap.org/soap/envelope/""><soap:Body>" &
-            "<Registration xmlns=""http://remoteconnect.velmetia.org/""><hardware>" & System.Security.SecurityElement.Escape(hardware) & "</hardware><location>Test lab</location></Registration></soap:Body></soap:Envelope>"
-        Using web As New WebClient
-            web.Headers.Add("Content-Type", "text/xml; charset=utf-8")
-            web.Headers.Add("SOAPAction", """http://remoteconnect.velmetia.org/Registration""")
-            Dim answer As String = web.UploadString("http://127.0.0.1:8085/RemoteConnect.asmx", envelope)
-            Return Text.RegularExpressions.Regex.Match(answer, "<Pid[^>]*>(\d+)</Pid>").Groups(1).Value
-        End Using
-    End Function
-
     <Fact>
     Public Sub SessionRunsFromLoginToCleanup()
-        Dim computer As New TestComputer(True)
-        Assert.False(String.IsNullOrEmpty(computer.HardwareToken))
+        Dim computer As New TestComputer
+        computer.Register()
+        Assert.True(computer.HardwareAuthenticate())
 
         Assert.True(computer.UserAuthenticate("jdoe", "secret-1"))
         Assert.True(computer.RetrieveConfiguration())
@@ -69,14 +69,17 @@ Public Class ClientComputerTests
 
     <Fact>
     Public Sub WrongPasswordIsRefused()
-        Dim computer As New TestComputer(True)
+        Dim computer As New TestComputer
+        computer.Register()
+        Assert.True(computer.HardwareAuthenticate())
         Assert.False(computer.UserAuthenticate("jdoe", "wrong"))
         Assert.False(computer.UserAuthenticate("nobody", "secret-1"))
     End Sub
 
     <Fact>
     Public Sub EnvironmentWithoutPidIsInvalid()
-        Dim computer As New TestComputer(False)
+        Dim computer As New TestComputer
+        computer.Pid = Nothing
         Dim refused As Exception = Assert.Throws(Of Exception)(Sub() computer.ValidateEnvironment())
         Assert.Equal("Invalid environment detected.  Missing pid number.", refused.Message)
         Assert.False(computer.HardwareAuthenticate())
