@@ -76,6 +76,31 @@ Public Class ClientComputerTests
         Assert.False(computer.UserAuthenticate("nobody", "secret-1"))
     End Sub
 
+    ''' <summary>
+    ''' The VPN stand-in (stubs/VpnClient) where the start command of the README finds it: the
+    ''' current directory, SYSTEMDRIVE and PROGRAMFILES.
+    ''' </summary>
+    <Fact>
+    Public Sub VpnIsEstablishedAndDisconnected()
+        Dim computer As New TestComputer
+        Dim was_vpn As Boolean = computer.isVpn
+        Dim started_in As String = Environment.CurrentDirectory
+        Dim vpn_client As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(Me.GetType().Assembly.Location), "..", "..", "..", "..", "..", "stubs", "VpnClient"))
+        Dim drive As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "vpn-test-drive")).FullName
+        Environment.SetEnvironmentVariable("SYSTEMDRIVE", drive)
+        Environment.SetEnvironmentVariable("PROGRAMFILES", vpn_client)
+        Environment.CurrentDirectory = vpn_client
+        computer.isVpn = True
+        Try
+            Assert.True(computer.InitializeConnection())
+            Assert.False(File.Exists(Path.Combine(drive, "tsclient", "velmetia.ini")))
+            Assert.True(computer.CloseConnection())
+        Finally
+            computer.isVpn = was_vpn
+            Environment.CurrentDirectory = started_in
+        End Try
+    End Sub
+
     <Fact>
     Public Sub EnvironmentWithoutPidIsInvalid()
         Dim computer As New TestComputer
