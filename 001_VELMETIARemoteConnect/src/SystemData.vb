@@ -482,7 +482,7 @@ Public Class SystemData
         System.Console.WriteLine(String.Format("[ci {0}] {1}", Date.Now.ToString("yyyy-MM-dd HH:mm:ss"), message))
     End Sub
 
-    Public Shared Sub LogException(ByVal state_message As String, ByRef ex As System.Exception)
+    Public Shared Sub LogException(ByVal state_message As String, ByVal ex As System.Exception)
         Dim logger As New System.Text.StringBuilder()
         logger.AppendLine(String.Format("'{0}' occurred while {1}.", ex.GetType().Name, state_message))
         logger.AppendLine(vbTab & ex.Message)
@@ -826,19 +826,21 @@ Public Class SystemData
 
         LogMessage("Grabbing IE Info.")
         Try
-            Dim reg_msie As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Internet Explorer")
-            If reg_msie IsNot Nothing Then
-                MsieVersion = CStr(reg_msie.GetValue("Version"))
-            End If
-            Dim reg_ieps As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Internet Settings")
-            If reg_ieps IsNot Nothing Then
-                ' The proxy is recorded only when ProxyEnable is exactly 1. Otherwise MsieProxy is
-                ' left untouched.
-                Dim proxyEnabled As Integer = CInt(reg_ieps.GetValue("ProxyEnable", 0))
-                If proxyEnabled = 1 Then
-                    MsieProxy = CStr(reg_ieps.GetValue("ProxyServer", String.Empty))
+            Using reg_msie As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Internet Explorer")
+                If reg_msie IsNot Nothing Then
+                    MsieVersion = CStr(reg_msie.GetValue("Version"))
                 End If
-            End If
+            End Using
+            Using reg_ieps As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Internet Settings")
+                If reg_ieps IsNot Nothing Then
+                    ' The proxy is recorded only when ProxyEnable is exactly 1. Otherwise MsieProxy is
+                    ' left untouched.
+                    Dim proxyEnabled As Integer = CInt(reg_ieps.GetValue("ProxyEnable", 0))
+                    If proxyEnabled = 1 Then
+                        MsieProxy = CStr(reg_ieps.GetValue("ProxyServer", String.Empty))
+                    End If
+                End If
+            End Using
         Catch ex As Exception
             LogException("Grabbing IE Info", ex)
         End Try
@@ -907,26 +909,28 @@ Public Class SystemData
             ' Only the Domain and Standard profiles are read. A missing profile key is skipped,
             ' and a missing EnableFirewall value is recorded as 0. The stored list is replaced
             ' only when the policy key exists.
-            Dim reg_fw As RegistryKey = Registry.LocalMachine.OpenSubKey("SYSTEM\ControlSet001\Services\SharedAccess\Parameters\FirewallPolicy")
-            Dim profileNames() As String = {"DomainProfile", "StandardProfile"}
-            If reg_fw IsNot Nothing Then
-                Dim lstWinFirewallProfiles As New List(Of WinFirewallProfile)
-                For Each name As String In profileNames
-                    Try
-                        Dim reg_fwProfile As RegistryKey = reg_fw.OpenSubKey(name)
-                        If reg_fwProfile IsNot Nothing Then
-                            Dim enabled As Integer = CInt(reg_fwProfile.GetValue("EnableFirewall", 0))
-                            Dim profile As New WinFirewallProfile
-                            profile.ProfileName = name
-                            profile.Enabled = enabled
-                            lstWinFirewallProfiles.Add(profile)
-                        End If
-                    Catch ex As Exception
-                        LogException(String.Format("Grabbing WindowsFirewall Status for {0}.", name), ex)
-                    End Try
-                Next
-                Me.listWindowsFirewallState = lstWinFirewallProfiles
-            End If
+            Using reg_fw As RegistryKey = Registry.LocalMachine.OpenSubKey("SYSTEM\ControlSet001\Services\SharedAccess\Parameters\FirewallPolicy")
+                Dim profileNames() As String = {"DomainProfile", "StandardProfile"}
+                If reg_fw IsNot Nothing Then
+                    Dim lstWinFirewallProfiles As New List(Of WinFirewallProfile)
+                    For Each name As String In profileNames
+                        Try
+                            Using reg_fwProfile As RegistryKey = reg_fw.OpenSubKey(name)
+                                If reg_fwProfile IsNot Nothing Then
+                                    Dim enabled As Integer = CInt(reg_fwProfile.GetValue("EnableFirewall", 0))
+                                    Dim profile As New WinFirewallProfile
+                                    profile.ProfileName = name
+                                    profile.Enabled = enabled
+                                    lstWinFirewallProfiles.Add(profile)
+                                End If
+                            End Using
+                        Catch ex As Exception
+                            LogException(String.Format("Grabbing WindowsFirewall Status for {0}.", name), ex)
+                        End Try
+                    Next
+                    Me.listWindowsFirewallState = lstWinFirewallProfiles
+                End If
+            End Using
         Catch ex As Exception
             LogException("Grabbing WindowsFirewall Status", ex)
         End Try
@@ -984,7 +988,7 @@ Public Class SystemData
             If (DiskSerialNumber <> String.Empty And DiskSerialNumber <> "u") Then
                 If DiskSerialNumber = other.DiskSerialNumber Then
                     compareResult.IncStrong("DiskSerialNumber")
-                ElseIf (String.IsNullOrEmpty(other.DiskSerialNumber) Or other.DiskSerialNumber.Equals("u")) Then
+                ElseIf (String.IsNullOrEmpty(other.DiskSerialNumber) OrElse other.DiskSerialNumber.Equals("u")) Then
                     ' hmm, this probably means that this system does not have permissions even though they are logged in as admin on some systems?
                     LogMessage(String.Format("DiskSerialNumber = {0}, probably a permission issue for Win32_PhysicalMedia", other.DiskSerialNumber))
                 End If

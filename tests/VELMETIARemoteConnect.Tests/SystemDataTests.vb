@@ -105,6 +105,10 @@ Public Class SystemDataTests
         Assert.False(result.Invalid)
         Assert.Equal(5, result.Strong)
         Assert.True(mine.EqualsSystem(other))
+
+        ' A disk serial that was never read at all counts the same way.
+        other.DiskSerialNumber = Nothing
+        Assert.True(mine.EqualsSystem(other))
     End Sub
 
     <Fact>
