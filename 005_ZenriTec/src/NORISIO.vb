@@ -551,31 +551,41 @@ Public Class NORISIO
                 TargetHttpWebRequest.Headers.Add("FileID", NewFile.FileID.ToString)
                 ' Set it to wait as long as it takes
                 TargetHttpWebRequest.Timeout = 9999999
-                Dim response As Net.HttpWebResponse = TargetHttpWebRequest.GetResponse
-                'create a stream to recieve the response
-                Dim responseStream As IO.Stream = response.GetResponseStream()
-
-                Dim fileStream(response.ContentLength) As Byte
-                Dim bytesToRead As Long = response.ContentLength
-                Dim totalBytesRead As Long = 0
-                Dim bytesRead As Integer
-                Do While bytesToRead > 0
-                    If bytesToRead < 1024 Then
-                        bytesRead = responseStream.Read(fileStream, totalBytesRead, bytesToRead)
-                    Else
-                        bytesRead = responseStream.Read(fileStream, totalBytesRead, 1024)
+                Using response As Net.HttpWebResponse = TargetHttpWebRequest.GetResponse
+                    'create a stream to recieve the response
+                    Dim responseStream As IO.Stream = response.GetResponseStream()
+                    Dim contentLength As Long = response.ContentLength
+                    If contentLength < 0 Then
+                        ' No Content-Length header: the body is read to its end to learn its length.
+                        Dim body As New IO.MemoryStream
+                        responseStream.CopyTo(body)
+                        body.Position = 0
+                        responseStream = body
+                        contentLength = body.Length
                     End If
-                    If bytesRead = 0 Then Exit Do
-                    totalBytesRead += bytesRead
-                    bytesToRead -= bytesRead
-                Loop
-                ''Saving the Stream
-                Dim writeStream As New IO.FileStream(CurrentWorkingDirectory & VELMETIADownloadFolder & NewFile.FileCode, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
 
-                writeStream.Write(fileStream, 0, totalBytesRead)
+                    Dim fileStream(contentLength) As Byte
+                    Dim bytesToRead As Long = contentLength
+                    Dim totalBytesRead As Long = 0
+                    Dim bytesRead As Integer
+                    Do While bytesToRead > 0
+                        If bytesToRead < 1024 Then
+                            bytesRead = responseStream.Read(fileStream, totalBytesRead, bytesToRead)
+                        Else
+                            bytesRead = responseStream.Read(fileStream, totalBytesRead, 1024)
+                        End If
+                        If bytesRead = 0 Then Exit Do
+                        totalBytesRead += bytesRead
+                        bytesToRead -= bytesRead
+                    Loop
+                    ''Saving the Stream
+                    Using writeStream As New IO.FileStream(CurrentWorkingDirectory & VELMETIADownloadFolder & NewFile.FileCode, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
 
-                responseStream.Close()
-                writeStream.Close()
+                        writeStream.Write(fileStream, 0, totalBytesRead)
+
+                        responseStream.Close()
+                    End Using
+                End Using
 
                 '' Raise the event to indicate that a file was downloaded
                 RaiseEvent FileDownloaded(NewFile)
@@ -743,7 +753,7 @@ Public Class NORISIO
         Dim ReturnValue As String = ""
 
         Try
-            Dim fs As System.IO.FileStream = New System.IO.FileStream(LocalFilePath, System.IO.FileMode.Open)
+            Dim fs As System.IO.FileStream = New System.IO.FileStream(LocalFilePath, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.Read)
             Dim crcStream As New CRCStream(fs)
             Dim reader As New System.IO.StreamReader(crcStream)
             Dim text As String = reader.ReadToEnd

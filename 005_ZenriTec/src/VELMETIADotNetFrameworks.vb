@@ -6,7 +6,7 @@ Public Class VELMETIADotNetFrameworks
     Public Event FrameworkDeterminationError(ErrorMessage As String)
     Public Event FrameworkDeterminationTimedOut()
     ''' <summary>
-    ''' This field is never cleared, so flags from earlier calls carry into later ones.
+    ''' Cleared at the start of each DetermineInstalledFrameworks call.
     ''' </summary>
     Private installedFrameworks As FrameworkEnum = FrameworkEnum.None
 
@@ -29,6 +29,7 @@ Public Class VELMETIADotNetFrameworks
         Dim FrameworksFound As Integer = 0
         Try
             FrameworksFound = 0
+            installedFrameworks = FrameworkEnum.None
             ' Failures here reach the outer handlers and skip GetPost4Frameworks.
             ' GetPost4Frameworks swallows all of its own errors.
             GetSub45Frameworks()
@@ -36,13 +37,13 @@ Public Class VELMETIADotNetFrameworks
             FrameworksFound = installedFrameworks
         Catch toe As TimeoutException
             RaiseEvent FrameworkDeterminationTimedOut()
+            Return
         Catch genEx As Exception
             VELMETIADebug.ReportErrorMessage(ZenriTec.LocalMachineID, "DetermineInstalledFrameworks: " & genEx.Message)
             RaiseEvent FrameworkDeterminationError(genEx.Message)
+            Return
         End Try
-        ' This runs even after a timeout or error. With no flags set, the caller also gets the
-        ' error event. With flags set, FrameworksDetermined still fires, carrying 0 if the throw
-        ' came before FrameworksFound was assigned.
+        ' Reached only when the scan finished; each call raises one event.
         If installedFrameworks > 0 Then
             RaiseEvent FrameworksDetermined(FrameworksFound)
         Else
@@ -57,10 +58,11 @@ Public Class VELMETIADotNetFrameworks
                 ' CInt(Nothing) gives 0.
                 Dim releaseKey As Integer = CInt(ndpKey.GetValue("Release"))
                 'https://docs.microsoft.com/en-us/dotnet/framework/migration-guide/how-to-determine-which-versions-are-installed
-                If releaseKey = 378389 Then
+                ' 4.5.1 is 378675 or 378758; each later 4.x release includes 4.5 and 4.5.1.
+                If releaseKey >= 378389 Then
                     installedFrameworks = installedFrameworks Or FrameworkEnum.v45
                 End If
-                If releaseKey = 378758 Then
+                If releaseKey >= 378675 Then
                     installedFrameworks = installedFrameworks Or FrameworkEnum.v451
                 End If
             End Using
@@ -74,30 +76,31 @@ Public Class VELMETIADotNetFrameworks
                 Try
                     ' Subkeys whose names don't start with "v" are skipped.
                     If versionKeyName.StartsWith("v") Then
-                        Dim versionKey As RegistryKey = ndpKey.OpenSubKey(versionKeyName)
-                        Dim name As String = CStr(versionKey.GetValue("Version", ""))
-                        Dim sp As String = versionKey.GetValue("SP", "").ToString()
-                        Dim install As String = versionKey.GetValue("Install", "").ToString()
-                        If versionKeyName.Contains("v2.0") Then
-                            installedFrameworks = installedFrameworks Or FrameworkEnum.v2
-                        End If
-                        If versionKeyName.Contains("v3.0") Then
-                            installedFrameworks = installedFrameworks Or FrameworkEnum.v3
-                        End If
-                        If versionKeyName.Contains("v3.5") Then
-                            installedFrameworks = installedFrameworks Or FrameworkEnum.v35
-                        End If
-                        If versionKeyName.Contains("v4") Then
-                            ' The v4 flags come from subkey names, not from values.
-                            For Each k1 As String In versionKey.GetSubKeyNames
-                                If k1.Contains("Client") Then
-                                    installedFrameworks = installedFrameworks Or FrameworkEnum.v4Client
-                                End If
-                                If k1.Contains("Full") Then
-                                    installedFrameworks = installedFrameworks Or FrameworkEnum.v4Full
-                                End If
-                            Next
-                        End If
+                        Using versionKey As RegistryKey = ndpKey.OpenSubKey(versionKeyName)
+                            Dim name As String = CStr(versionKey.GetValue("Version", ""))
+                            Dim sp As String = versionKey.GetValue("SP", "").ToString()
+                            Dim install As String = versionKey.GetValue("Install", "").ToString()
+                            If versionKeyName.Contains("v2.0") Then
+                                installedFrameworks = installedFrameworks Or FrameworkEnum.v2
+                            End If
+                            If versionKeyName.Contains("v3.0") Then
+                                installedFrameworks = installedFrameworks Or FrameworkEnum.v3
+                            End If
+                            If versionKeyName.Contains("v3.5") Then
+                                installedFrameworks = installedFrameworks Or FrameworkEnum.v35
+                            End If
+                            If versionKeyName.Contains("v4") Then
+                                ' The v4 flags come from subkey names, not from values.
+                                For Each k1 As String In versionKey.GetSubKeyNames
+                                    If k1.Contains("Client") Then
+                                        installedFrameworks = installedFrameworks Or FrameworkEnum.v4Client
+                                    End If
+                                    If k1.Contains("Full") Then
+                                        installedFrameworks = installedFrameworks Or FrameworkEnum.v4Full
+                                    End If
+                                Next
+                            End If
+                        End Using
                     End If
                 Catch ex As Exception
                     'ignore errors here

@@ -49,6 +49,13 @@ Public Class ServiceTests
             ' v2 (1), v3.5 (4) and 4.5 by its release number (32). Mono's registry keeps key names in
             ' lower case, so the "Full" subkey reads "full" and the v4 Full flag (16) stays off here.
             Assert.Equal(1 + 4 + 32, found)
+
+            ' A later release (4.8) holds 4.5 and 4.5.1 (64) as well.
+            Using full As RegistryKey = Registry.LocalMachine.CreateSubKey(ndp & "\v4\Full")
+                full.SetValue("Release", 528040)
+            End Using
+            frameworks.DetermineInstalledFrameworks()
+            Assert.Equal(1 + 4 + 32 + 64, found)
         Finally
             If existed Then
                 Registry.LocalMachine.DeleteSubKeyTree(ndp & "\v2.0.50727")
