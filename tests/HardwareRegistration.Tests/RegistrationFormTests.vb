@@ -1,6 +1,8 @@
+Imports System.ServiceModel
+
 ''' <summary>
 ''' The registration window against the running stand-in RemoteConnect server (stubs/Server), with
-''' no ZenriTec service answering; run under Xvfb.
+''' no ZenriTec service answering unless a test opens one; run under Xvfb.
 ''' </summary>
 Public Class RegistrationFormTests
 
@@ -36,6 +38,26 @@ Public Class RegistrationFormTests
             registered = True
             Close()
         End Sub
+    End Class
+
+    ''' <summary>
+    ''' The updater service's endpoint as a window that is no administrator finds it: it records the
+    ''' relaunch it is asked for and starts nothing.
+    ''' </summary>
+    <ServiceBehavior(InstanceContextMode:=InstanceContextMode.Single)>
+    Private Class RelaunchingService
+        Implements VELMETIA.IZenriTecInterface
+
+        Public Launched As String
+
+        Public Function SerializedHardwareString() As String Implements VELMETIA.IZenriTecInterface.SerializedHardwareString
+            Return New SystemData(True).toXmlString()
+        End Function
+
+        Public Function LaunchVELMETIAApp(ByVal VELMETIAAppPath As String) As String Implements VELMETIA.IZenriTecInterface.LaunchVELMETIAApp
+            Launched = VELMETIAAppPath
+            Return "Started " & VELMETIAAppPath
+        End Function
     End Class
 
     Private Shared Function Registered(ByVal form As RegistrationForm, ByVal location As String) As String
@@ -77,5 +99,28 @@ Public Class RegistrationFormTests
         Assert.False(form.enable_token.Enabled)
         Assert.Equal("Invalid Token.", Registered(form, "Test lab"))
         form.CloseAfterTest()
+    End Sub
+
+    <Fact>
+    Public Sub NonAdministratorLeavesTheRegistrationToTheRelaunchedWindowAndExitsWithZero()
+        ' The program runs as the user nobody, from a copy that user can read.
+        Dim folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        For Each built As String In Directory.GetFiles(Path.GetDirectoryName(GetType(RegistrationForm).Assembly.Location))
+            File.Copy(built, Path.Combine(folder, Path.GetFileName(built)))
+        Next
+        Dim service As New RelaunchingService
+        Dim host As New ServiceHost(service, New Uri("http://localhost:8084/ZenriTec"))
+        host.AddServiceEndpoint(GetType(VELMETIA.IZenriTecInterface), New WSHttpBinding(SecurityMode.None), "")
+        host.Open()
+        Try
+            Dim window As Process = Process.Start("su", String.Format("-s /bin/sh nobody -c ""cd {0} && MONO_IOMAP=all xvfb-run -a mono HardwareRegistration.exe""", folder))
+            Assert.True(window.WaitForExit(120000))
+            Assert.Equal(Path.Combine(folder, "HardwareRegistration.exe"), service.Launched)
+            Assert.Equal(0, window.ExitCode)
+        Finally
+            host.Close()
+            Directory.Delete(folder, True)
+        End Try
     End Sub
 End Class

@@ -262,6 +262,8 @@ Public Class RegistrationForm
             ' throwing. Otherwise it continues unelevated, and the machine env-var writes may then
             ' raise SecurityException.
             If did_launch Then
+                ' The relaunched copy registers, so closing this one is not reported as a failure.
+                RemoveHandler Me.FormClosing, AddressOf RegistrationForm_Closed
                 ' Application.Exit returns to the caller, so the rest of Load still runs before
                 ' the message loop ends.
                 Application.Exit()
@@ -515,7 +517,7 @@ Public Class RegistrationForm
             Loop
 
         Finally
-            If Not client Is Nothing And client.State = ServiceModel.CommunicationState.Opened Then
+            If Not client Is Nothing AndAlso client.State = ServiceModel.CommunicationState.Opened Then
                 client.Close()
             End If
         End Try
