@@ -39,7 +39,7 @@ Namespace RemoteConnect
         Public Property HardwareToken As String
             Get
                 ' the hardware token seems to need validation after it has been created for some period of time.  Not sure why.
-                If (DateTime.Now - hardware_token_created).Minutes > 5 Then
+                If (DateTime.Now - hardware_token_created).TotalMinutes > 5 Then
                     LogMessage("Hardware token has expired, reauthenticating hardware.")
                     HardwareAuthenticate()
                 End If
@@ -137,7 +137,7 @@ Namespace RemoteConnect
 
                             If String.IsNullOrEmpty(serialized_hardware) Then Threading.Thread.Sleep(2500)
                         Finally
-                            If (client IsNot Nothing) And (client.State = CommunicationState.Opened) Then
+                            If (client IsNot Nothing) AndAlso (client.State = CommunicationState.Opened) Then
                                 client.Close()
                             End If
                         End Try
@@ -460,7 +460,7 @@ Namespace RemoteConnect
 
             Try
                 Dim local_devices As Microsoft.Win32.RegistryKey
-                Dim terminal_server_client As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Terminal Server Client", True)
+                Dim terminal_server_client As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Terminal Server Client")
                 local_devices = terminal_server_client.OpenSubKey("LocalDevices", True)
 
                 If local_devices Is Nothing Then
@@ -479,7 +479,10 @@ Namespace RemoteConnect
 
                 WriteRdpSharedPermissions()
 
-                RdpFileName = String.Format("{0}.{1}", IO.Path.GetTempFileName(), SessionInformation.ConfigurationFileExtension)
+                ' The empty file GetTempFileName creates becomes the configuration file.
+                Dim temp_file As String = IO.Path.GetTempFileName()
+                RdpFileName = String.Format("{0}.{1}", temp_file, SessionInformation.ConfigurationFileExtension)
+                File.Move(temp_file, RdpFileName)
                 File.WriteAllText(RdpFileName, session_information.ConfigurationSettings)
                 Return True
 
@@ -554,8 +557,10 @@ Namespace RemoteConnect
             Try
                 If (Not ping_thread Is Nothing) AndAlso ping_thread.IsAlive Then ping_thread.Abort()
                 service.DeleteSession(hardware_token, user_token)
+                Return True
             Catch ex As Exception
                 LogMessage("An exception occurred while aborting the ping thread or closing the session. Continuing.")
+                Return False
             End Try
 
         End Function
@@ -611,6 +616,8 @@ Namespace RemoteConnect
                     Return False
                 End Try
             End If
+            ' Without a VPN there is nothing to close.
+            Return True
         End Function
 #End Region
     End Class

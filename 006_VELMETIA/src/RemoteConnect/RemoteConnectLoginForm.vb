@@ -130,6 +130,8 @@ Public Class RemoteConnectLoginForm
             DisableControls()
 
         Catch ex As Exception
+            ' Without a client there is no log to write to or clean up.
+            If Client Is Nothing Then Environment.Exit(1000)
             Client.LogError("UI Initialization", ex)
             ExitWithError(1000)
         End Try
