@@ -455,7 +455,7 @@ Public Class RemoteConnectLoginForm
 
 #End Region
 
-    Private Sub StatusLabel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles StatusLabel.DoubleClick
+    Private Sub StatusLabel_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles StatusLabel.DoubleClick
         Try
             ViewLog()
         Catch ex As Exception

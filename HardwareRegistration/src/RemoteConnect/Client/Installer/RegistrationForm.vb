@@ -469,7 +469,7 @@ Public Class RegistrationForm
             RegistrationTokenTextBox.Enabled = False
         End If
     End Sub
-    Private Sub StatusLabel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StatusLabel.DoubleClick
+    Private Sub StatusLabel_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StatusLabel.DoubleClick
         Try
             ' Opens the log file with its associated application.
             System.Diagnostics.Process.Start(StdOutLogger.LogFile)
