@@ -319,15 +319,13 @@ Public Class NORISIO
         If theFile.IsService Then
             If Not WindowsServiceIsInstalled(OldFileName) Then
                 ''there is no existing windows service install it.
-                Dim installer As New VELMETIAServiceInstaller
                 Try
 
-                    installer.InstallService(CurrentFilePath, OldFileName, "VELMETIA " & OldFileName)
+                    VELMETIAServiceInstaller.InstallService(CurrentFilePath, OldFileName, "VELMETIA " & OldFileName)
                 Catch ex As Exception
                     RaiseEvent FileDecompressionError("Error Installing Windows Service: " & ex.Message)
                     VELMETIADebug.ReportErrorMessage(ZenriTec.LocalMachineID, "ReplaceOriginalWithNewlyDecompressed: " & ex.Message)
                 End Try
-                installer = Nothing
             Else
 
             End If
@@ -436,8 +434,7 @@ Public Class NORISIO
         Dim CompressedFilePath As String = Me.CurrentWorkingDirectory & Me.VELMETIADownloadFolder & theFile.FileCode
         Dim DecompressedFilePath As String = CompressedFilePath & ".tmp"
         If Not File.Exists(DecompressedFilePath) Then
-            result = False
-            Exit Function
+            Return False
         End If
         '' Check file size
         Dim DecompressedFileSize As Long = GetFileSize(DecompressedFilePath)
@@ -455,8 +452,7 @@ Public Class NORISIO
         Dim CompressedFilePath As String = Me.CurrentWorkingDirectory & Me.VELMETIADownloadFolder & theFile.FileCode
         Dim DecompressedFilePath As String = CompressedFilePath & ".tmp"
         If Not File.Exists(DecompressedFilePath) Then
-            result = False
-            Exit Function
+            Return False
         End If
         '' Get the CRC
         Dim DecompressedCRC As String = GetCRCValue(DecompressedFilePath)
@@ -469,7 +465,6 @@ Public Class NORISIO
 
 #Region ":: FILE DECOMPRESSION"
     Private Function DecompressFile(ByVal theFile As VELMETIAClientApplicationFile) As Boolean
-        Dim result As Boolean = False
         '' Build the file sources
         Dim CompressedFilePath As String = Me.CurrentWorkingDirectory & Me.VELMETIADownloadFolder & theFile.FileCode
         Dim DecompressedFilePath As String = CompressedFilePath & ".tmp"
@@ -477,8 +472,7 @@ Public Class NORISIO
             Return False
         End If
         If Not File.Exists(CompressedFilePath) Then
-            result = False
-            Exit Function
+            Return False
         End If
         If File.Exists(DecompressedFilePath) Then
             DeleteVELMETIAFile(DecompressedFilePath)
@@ -527,8 +521,7 @@ Public Class NORISIO
         End If
 
         '' done
-        result = DezipWorked
-        Return result
+        Return DezipWorked
     End Function
 #End Region
 

@@ -141,9 +141,7 @@ Public Class RemoteConnectLoginForm
 
 #Region "Entry Point"
     Public Shared Sub Main()
-        Dim FormInstance As RemoteConnectLoginForm
-        FormInstance = New RemoteConnectLoginForm
-        Application.Run(FormInstance)
+        Application.Run(New RemoteConnectLoginForm)
     End Sub
 
 #End Region

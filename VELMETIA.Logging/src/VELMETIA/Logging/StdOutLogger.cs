@@ -142,13 +142,11 @@ namespace VELMETIA.Logging
             buffer.AppendLine($"\'{ex.GetType().Name}' occurred while {state_message}.");
             buffer.AppendLine("\t" + ex.Message);
 
-            string stack_line;
             // ex.StackTrace is null for an exception that was never thrown; the trace is split on
             // CR LF only.
             foreach (string line in Microsoft.VisualBasic.Strings.Split(ex.StackTrace, "\r\n", -1, Microsoft.VisualBasic.CompareMethod.Binary))
             {
-                stack_line = line;
-                buffer.AppendLine("\t" + stack_line);
+                buffer.AppendLine("\t" + line);
             }
 
             //list inner exceptions
@@ -167,11 +165,9 @@ namespace VELMETIA.Logging
                 // Inner exceptions show only their message and trace, without the type name.
                 buffer.AppendLine(indentation + ex.Message);
                 //stack trace is broken into lines and indented as well
-                string _trace_line;
                 foreach (string line in Microsoft.VisualBasic.Strings.Split(ex.StackTrace, "\r\n", -1, Microsoft.VisualBasic.CompareMethod.Binary))
                 {
-                    _trace_line = line;
-                    buffer.AppendLine($"{indentation}{_trace_line}");
+                    buffer.AppendLine($"{indentation}{line}");
                 }
             }
 

@@ -485,7 +485,6 @@ Public Class RegistrationForm
     ''' propagates, which Serialized treats as a reason to scan locally.
     ''' </summary>
     Public Function ComputerSerialized() As String
-        Dim nret As String = String.Empty
         Dim client As ZenriTecInterfaceClient = Nothing
         Dim retry_count As Integer = 0
         Dim retry_max As Integer = 5
@@ -522,8 +521,7 @@ Public Class RegistrationForm
             End If
         End Try
 
-        nret = SerializedString_result
-        Return nret
+        Return SerializedString_result
     End Function
 
 End Class
