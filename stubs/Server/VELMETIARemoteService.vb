@@ -56,7 +56,7 @@ Namespace StandIn
         Private Shared Function ManifestFile(ByVal file As PatchFile) As VELMETIAClientApplicationFile
             Dim crc As String
             Using stream As New ZenriTec.CRCStream(IO.File.OpenRead(file.FullPath))
-                stream.CopyTo(Stream.Null)
+                stream.CopyTo(IO.Stream.Null)
                 crc = stream.ReadCrc.ToString("X8")
             End Using
             Return New VELMETIAClientApplicationFile With {

@@ -20,7 +20,7 @@ Public Class CycleTests
             Dim placed As String = folder & entry.FileName.Replace("\"c, Path.DirectorySeparatorChar)
             Assert.Equal(entry.FileSize, New FileInfo(placed).Length)
             Using stream As New CRCStream(File.OpenRead(placed))
-                stream.CopyTo(Stream.Null)
+                stream.CopyTo(IO.Stream.Null)
                 Assert.Equal(entry.FileCRC, stream.ReadCrc.ToString("X8"))
             End Using
             written(placed) = File.GetLastWriteTimeUtc(placed)

@@ -14,7 +14,7 @@ Public Class NorisioTests
 
     Private Shared Function Crc(ByVal data() As Byte) As String
         Using stream As New CRCStream(New MemoryStream(data))
-            stream.CopyTo(Stream.Null)
+            stream.CopyTo(IO.Stream.Null)
             Return stream.ReadCrc.ToString("X8")
         End Using
     End Function
