@@ -44,7 +44,7 @@ Public Class VELMETIADotNetFrameworks
             Return
         End Try
         ' Reached only when the scan finished; each call raises one event.
-        If installedFrameworks > 0 Then
+        If installedFrameworks > FrameworkEnum.None Then
             RaiseEvent FrameworksDetermined(FrameworksFound)
         Else
             RaiseEvent FrameworkDeterminationError("Unable to determine installed frameworks.")
@@ -91,11 +91,11 @@ Public Class VELMETIADotNetFrameworks
                             End If
                             If versionKeyName.Contains("v4") Then
                                 ' The v4 flags come from subkey names, not from values.
-                                For Each k1 As String In versionKey.GetSubKeyNames
-                                    If k1.Contains("Client") Then
+                                For Each subKeyName As String In versionKey.GetSubKeyNames
+                                    If subKeyName.Contains("Client") Then
                                         installedFrameworks = installedFrameworks Or FrameworkEnum.v4Client
                                     End If
-                                    If k1.Contains("Full") Then
+                                    If subKeyName.Contains("Full") Then
                                         installedFrameworks = installedFrameworks Or FrameworkEnum.v4Full
                                     End If
                                 Next
